@@ -225,7 +225,7 @@ Public Class formMakeVOL
 
             Try
                 Proc = New System.Diagnostics.Process
-                Proc.StartInfo.FileName = VT
+                Proc.StartInfo.FileName = System.IO.Path.GetFullPath(VT)
                 Proc.StartInfo.CreateNoWindow = True
                 Proc.StartInfo.UseShellExecute = False
                 ' The options come first, then the archive and the file. Each path is quoted so
