@@ -23,7 +23,8 @@ Public Class FormMakeVOLTests
     End Function
 
     ' Shows the dialog as the start does and pumps it until Button1 reads "Close". Each message
-    ' box is kept in Messages and answered with answer, or OK where it has no such button.
+    ' box's text (Mono's MessageBoxForm keeps it in msgbox_text) is kept in Messages, and the box
+    ' is answered with answer, or OK where it has no such button.
     Private Function Run(ByVal Info() As fileInfo, Optional ByVal Overwrite As Boolean = False, Optional ByVal answer As String = "OK", Optional ByVal abort As Boolean = False) As Form
         Dim f As New formMakeVOL(Archive, Info, Overwrite)
         Dim t As New Timer With {.Interval = 5}
