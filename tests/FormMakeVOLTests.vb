@@ -90,8 +90,9 @@ Public Class FormMakeVOLTests
         If answer = "Yes" Then
             Assert.False(File.Exists(Archive))
         Else
-            Assert.InRange(Entries().Count, 1, 2)
-            Assert.Equal("a.txt -rle a.txt", Entries()(0))
+            Dim kept As List(Of String) = Entries()
+            Assert.InRange(kept.Count, 1, 2)
+            Assert.Equal("a.txt -rle a.txt", kept(0))
         End If
     End Sub
 
