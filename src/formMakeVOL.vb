@@ -233,6 +233,7 @@ Public Class formMakeVOL
                 Proc.StartInfo.Arguments = Checked(cnt).getArgs() & " """ & Archive & """ """ & Checked(cnt).getPathFull() & """"
                 Proc.Start()
                 Proc.WaitForExit()
+                Proc.Close()
             Catch ex As Exception
                 ' A failed start is shown and the loop moves on, so that file is skipped but still
                 ' counted in progress.
@@ -244,9 +245,7 @@ Public Class formMakeVOL
 
         iFinish = Now
         Dim d As Integer
-        ' Seconds from day-of-year and clock fields. For example, day 10 23:59:50 to day 11
-        ' 00:00:05 gives 950405 - 950390 = 15.
-        d = ((iFinish.DayOfYear * 86400) + (iFinish.Hour * 3600) + (iFinish.Minute * 60) + iFinish.Second) - ((iStart.DayOfYear * 86400) + (iStart.Hour * 3600) + (iStart.Minute * 60) + iStart.Second)
+        d = DateDiff(DateInterval.Second, iStart, iFinish)
         Status.Text = "Finished " & Checked.Length & " files in " & d & " seconds."
 
         Return Nothing
