@@ -13,11 +13,9 @@ Public Class fileInfo
         ' For "C:\a\b.vt" fileOnly is "b.vt" and pathOnly is "C:\a\" with the trailing backslash
         ' kept. Without a backslash, pathOnly is "".
         Dim pathParts() As String = Split(Path, "\", -1, CompareMethod.Text)
-        Dim uPathParts(pathParts.Length - 1) As String
-        uPathParts = pathParts
 
         pathFull = Path
-        fileOnly = uPathParts(uPathParts.Length - 1)
+        fileOnly = pathParts(pathParts.Length - 1)
         pathOnly = Path.Substring(0, Path.Length - fileOnly.Length)
 
         optComp = Compression
@@ -124,11 +122,9 @@ Public Class formMakeVOL
 
         '' Declare local variables
         Dim PathParts() As String = Split(Archive, "\", -1, CompareMethod.Text)
-        Dim uPathParts(PathParts.Length - 1) As String
-        uPathParts = PathParts
         ' Keeps the trailing backslash. An archive name with no directory gives "", which
         ' Directory.Exists rejects.
-        Dim PathOnly As String = Archive.Substring(0, Archive.Length - uPathParts(uPathParts.Length - 1).Length)
+        Dim PathOnly As String = Archive.Substring(0, Archive.Length - PathParts(PathParts.Length - 1).Length)
         Dim FileOnly As String
         Dim cnt As Integer = 0
 
@@ -150,8 +146,7 @@ Public Class formMakeVOL
             Return "The specified path for Vt.exe is invalid."
         End If
 
-        Dim uInfo(Info.Length - 1) As fileInfo
-        uInfo = Info
+        Dim uInfo() As fileInfo = Info
 
         '' Do some preliminary checking and make sure everything exists
         If uInfo.Length = 0 Then
