@@ -125,7 +125,6 @@ Public Class formMakeVOL
         ' Keeps the trailing backslash. An archive name with no directory gives "", which
         ' Directory.Exists rejects.
         Dim PathOnly As String = Archive.Substring(0, Archive.Length - PathParts(PathParts.Length - 1).Length)
-        Dim FileOnly As String
         Dim cnt As Integer = 0
 
         Dim s As fileInfo
