@@ -177,7 +177,7 @@ Public Class formMakeVOL
             If s.getViewItem.Checked Then
                 ' An empty Checked(0) means nothing has been added yet, so the array grows only
                 ' from the second checked file on.
-                If Checked(0) Is Nothing = False Then
+                If Checked(0) IsNot Nothing Then
                     ReDim Preserve Checked(Checked.Length)
                 End If
                 Checked(Checked.Length - 1) = s
